@@ -162,7 +162,7 @@ Public Sub SetKey(ByVal aKey As String, ByVal aPCC As String)
 
     'Prepare first session key 1
     KeyLen = Len(aKey)
-    KeyBytes = System.Text.Encoding.Unicode.GetBytes(StrConv(aKey, VbStrConv.None))  'Convert key into bytes
+    KeyBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(aKey, VbStrConv.None))  'Convert key into bytes
 
     For I = 0 To PR1 - 1
         K1(I) = I
@@ -195,7 +195,7 @@ Public Sub SetKey(ByVal aKey As String, ByVal aPCC As String)
 
     'Alter session key 2 with personal crypto code
     PCCLen = Len(aPCC)
-    PCCBytes = System.Text.Encoding.Unicode.GetBytes(StrConv(aPCC, VbStrConv.None))  'Convert PCC into bytes
+    PCCBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(aPCC, VbStrConv.None))  'Convert PCC into bytes
     If PCCLen > 0 Then
         For I = 0 To 22
             T2(I) = T2(I) Xor PCCBytes(I Mod PCCLen)
@@ -360,7 +360,7 @@ Private Function EncodeFile(ByVal SourceFile As String, ByVal TargetFile As Stri
     HuffEncodeByte(FileContent, UBound(FileContent) + 1)
     If AbortUltraRun = True Then GoTo NoWritingToFile
 
-    FileIdentBytes = System.Text.Encoding.Unicode.GetBytes(StrConv(FILE_VERSION, VbStrConv.None))
+    FileIdentBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(FILE_VERSION, VbStrConv.None))
 
     'Prepare filename and extension for encoding
     FileName = RandomDummy()
@@ -372,7 +372,7 @@ Private Function EncodeFile(ByVal SourceFile As String, ByVal TargetFile As Stri
     'Set key for algo and encode filename string
     SetKey(Key, PCC)
     Dim FileNameBytes() As Byte
-    FileNameBytes = System.Text.Encoding.Unicode.GetBytes(StrConv(FileName, VbStrConv.None))
+    FileNameBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(FileName, VbStrConv.None))
     For I = 0 To UBound(FileNameBytes)
         FileNameBytes(I) = EncodeByte(FileNameBytes(I))
     Next
@@ -617,7 +617,7 @@ Public Function CheckUltraFile(ByVal Source As String) As Short
     FileClose(fopen)
 
     'Convert bytes to string and check against the File Identification String
-    FileIdentString = StrConv(System.Text.Encoding.Unicode.GetString(FileIdentifier), VbStrConv.None)
+    FileIdentString = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(FileIdentifier), VbStrConv.None)
 
     If FileIdentString = FILE_VERSION Then
         'Now we can take a very calculated guess
@@ -659,9 +659,9 @@ Public Function EncodeString(ByRef TextIn As String, ByRef KeyString As String, 
     'Encrypt the text
     'The string must first be converted into a bytearray to make sure all characters are converted
     Dim bytesToEncrypt() As Byte
-    bytesToEncrypt = System.Text.Encoding.Unicode.GetBytes(StrConv(TempStr, VbStrConv.None))  'We simply convert chars into bytes
+    bytesToEncrypt = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(TempStr, VbStrConv.None))  'We simply convert chars into bytes
     EncodeByteArray(bytesToEncrypt)
-    TempStr = StrConv(System.Text.Encoding.Unicode.GetString(bytesToEncrypt), VbStrConv.None)
+    TempStr = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytesToEncrypt), VbStrConv.None)
 
     'Base64 the encrypted text
     TempStr = EncodeStr64(TempStr, TEXT_MAXPERLINE)
@@ -695,15 +695,15 @@ Public Function DecodeString(ByRef TextIn As String, ByRef KeyString As String, 
 
     'Decrypt the text
     Dim bytesToDecrypt() As Byte
-    bytesToDecrypt = System.Text.Encoding.Unicode.GetBytes(StrConv(Temp1, VbStrConv.None))  'We simply convert chars into bytes
+    bytesToDecrypt = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(Temp1, VbStrConv.None))  'We simply convert chars into bytes
     DecodeByteArray(bytesToDecrypt)
-    Temp1 = StrConv(System.Text.Encoding.Unicode.GetString(bytesToDecrypt), VbStrConv.None)
+    Temp1 = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytesToDecrypt), VbStrConv.None)
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
     'Verify encoded data before returning original text
     Lng1 = Asc(Left(Temp1, 1))  'The location of the checksum values
-    'Check that LenDummy doesn't exceed the maxlength of the text
-    If Lng1 > Len(Temp1) - 2 Then GoTo LErrExit
+    'Check that LenDummy holds the two check bytes and doesn't exceed the maxlength of the text
+    If Lng1 < 2 Or Lng1 > Len(Temp1) - 2 Then GoTo LErrExit
     Temp2 = Left(Temp1, Lng1)  'The dummy string storing the checksum values
     bytCalc1 = Asc(Mid(Temp2, Len(Temp2) - 1, 1))
     bytCalc2 = Asc(Mid(Temp2, Len(Temp2), 1))  'Grab original values
@@ -848,9 +848,9 @@ End Sub
 '#################################################################
 Private Function HuffDecodeString(ByRef Text As String) As String
     Dim TextBytes() As Byte
-    TextBytes = System.Text.Encoding.Unicode.GetBytes(StrConv(Text, VbStrConv.None)) 'Convert string to byte array
+    TextBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(Text, VbStrConv.None)) 'Convert string to byte array
     HuffDecodeByte(TextBytes, Len(Text))
-    HuffDecodeString = StrConv(System.Text.Encoding.Unicode.GetString(TextBytes), VbStrConv.None)
+    HuffDecodeString = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(TextBytes), VbStrConv.None)
 End Function
 
 '#################################################################
@@ -861,9 +861,9 @@ End Function
 '#################################################################
 Private Function HuffEncodeString(ByRef Text As String) As String
     Dim TextBytes() As Byte
-    TextBytes = System.Text.Encoding.Unicode.GetBytes(StrConv(Text, VbStrConv.None)) 'Convert string to byte array
+    TextBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(Text, VbStrConv.None)) 'Convert string to byte array
     HuffEncodeByte(TextBytes, Len(Text))
-    HuffEncodeString = StrConv(System.Text.Encoding.Unicode.GetString(TextBytes), VbStrConv.None)
+    HuffEncodeString = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(TextBytes), VbStrConv.None)
 End Function
 
 '#################################################################
@@ -918,7 +918,7 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
         ReDim Preserve byteArray(ByteLen + 3)
         If ByteLen > 0 Then
             'Byte-by-byte exchange since size of existing content is unknown
-            CopyMem(byteArray(4), byteArray(0), ByteLen)
+            Array.Copy(byteArray, 0, byteArray, 4, ByteLen)
         End If
         byteArray(0) = Asc("H")
         byteArray(1) = Asc("E")
@@ -1051,7 +1051,7 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     If BytesNeeded = 0 Or BytesNeeded > ByteLen Then
         'Store the data as an uncompressed record
         ReDim Preserve byteArray(ByteLen + 3)
-        CopyMem(byteArray(4), byteArray(0), ByteLen)  'Byte-by-byte exchange since size of existing content is unknown
+        Array.Copy(byteArray, 0, byteArray, 4, ByteLen)  'Byte-by-byte exchange since size of existing content is unknown
         byteArray(0) = Asc("H") : byteArray(1) = Asc("E")
         byteArray(2) = Asc("0") : byteArray(3) = 13
         Exit Sub
@@ -1077,7 +1077,7 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     Next
     chars(ByteIndex) = CRC
     ByteIndex = ByteIndex + 1  ' First element in original character after header
-    CopyMem(chars(ByteIndex), ByteLen, 4)
+    BitConverter.GetBytes(ByteLen).CopyTo(chars, ByteIndex)
     ByteIndex = ByteIndex + 4  ' First element in bitstring
 
     bitReverse(0) = 1
@@ -1099,7 +1099,7 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
         If CharValue(I).Count > 0 Then CharCount = CharCount + 1
     Next I
 
-    CopyMem(chars(ByteIndex), CharCount, 2)
+    BitConverter.GetBytes(CharCount).CopyTo(chars, ByteIndex)
     ByteIndex = ByteIndex + 2
     CharCount = 0
     For I = 0 To 255
@@ -1176,7 +1176,7 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
         ByteIndex = ByteIndex + 1
     End If
     ReDim byteArray(0 To ByteIndex - 1)
-    CopyMem(byteArray(0), chars(0), ByteIndex)
+    Array.Copy(chars, byteArray, ByteIndex)
     '##########################################################################
     '# FINISHED ENCODING THE STREAM
 End Sub
@@ -1210,7 +1210,7 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
         '*************************************************************************
         '***** CASE:  NO COMPRESSION
         '*************************************************************************
-        CopyMem(byteArray(0), byteArray(4), ByteLen - 4)
+        Array.Copy(byteArray, 4, byteArray, 0, ByteLen - 4)
         ReDim Preserve byteArray(0 To ByteLen - 5)
         Exit Sub
 
@@ -1234,7 +1234,7 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     CRC = byteArray(Index - 1)
     Index = Index + 1
 
-    CopyMem(NewLen, byteArray(Index - 1), 4)  ' Get length of file
+    NewLen = BitConverter.ToInt32(byteArray, Index - 1)  ' Get length of file
     Index = Index + 4
 
     If NewLen = 0 Then Exit Sub
@@ -1245,7 +1245,7 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     '##########################################################################
 
     '### READ HUFFMAN INDEX
-    CopyMem(NumberOfChars, byteArray(Index - 1), 2)  ' Get number of characters in the tree
+    NumberOfChars = BitConverter.ToInt16(byteArray, Index - 1)  ' Get number of characters in the tree
     Index = Index + 2
     For I = 1 To NumberOfChars
         Char_Renamed = byteArray(Index - 1)
@@ -1364,7 +1364,7 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     If bytCalcCRC <> CRC Then UltraReturnValue = 5
 
     ReDim byteArray(0 To CharCount - 1)
-    CopyMem(byteArray(0), ReadBuf(0), CharCount)
+    Array.Copy(ReadBuf, byteArray, CharCount)
 End Sub
 
 '#################################################################
@@ -1537,7 +1537,7 @@ Private Function EncodeStr64(ByRef encString As String, ByVal MaxPerLine As Shor
             End If
         Next lngTMP
         'Get string from bytCalc()
-        EncodeStr64 = StrConv(System.Text.Encoding.Unicode.GetString(bytCalc), VbStrConv.None)
+        EncodeStr64 = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytCalc), VbStrConv.None)
     End If
 
     'Now, deal with remaining (1 or 2 chars)
@@ -1555,7 +1555,7 @@ Private Function EncodeStr64(ByRef encString As String, ByVal MaxPerLine As Shor
             'Encode quantum
             EncodeQuantumB(bytQuantum)
             'Get string from the last Base64 quantum
-            strSnippet = StrConv(System.Text.Encoding.Unicode.GetString(bytQuantum), VbStrConv.None)
+            strSnippet = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytQuantum), VbStrConv.None)
             'Replace the filler bytes with padding chars
             strSnippet = Left(strSnippet, 2) & "=="
         Case 2
@@ -1568,7 +1568,7 @@ Private Function EncodeStr64(ByRef encString As String, ByVal MaxPerLine As Shor
             'Encode quantum
             EncodeQuantumB(bytQuantum)
             'Get string from the last Base64 quantum
-            strSnippet = StrConv(System.Text.Encoding.Unicode.GetString(bytQuantum), VbStrConv.None)
+            strSnippet = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytQuantum), VbStrConv.None)
             'Replace the filler byte with a padding char
             strSnippet = Left(strSnippet, 3) & "="
     End Select
@@ -1626,7 +1626,7 @@ Private Function DecodeStr64(ByRef decString As String) As String
     Next CharPos
 
     'Make sure the length of the destination strings matches the length of the source string
-    DecodeStr64 = StrConv(System.Text.Encoding.Unicode.GetString(bytDestin), VbStrConv.None)
+    DecodeStr64 = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytDestin), VbStrConv.None)
     DecodeStr64 = Left(DecodeStr64, intCounter)
 End Function
 
@@ -2042,11 +2042,5 @@ Public Function TrimText(ByVal aText As String) As String
 
     TrimText = aText
 End Function
-
-'#################################################################
-'#  CopyMem:
-'#  Declares the Win32 API function RtlMoveMemory
-'#################################################################
-Private Declare Sub CopyMem Lib "kernel32" Alias "RtlMoveMemory" (ByRef Destination As String, ByRef Source As String, ByVal Length As Integer)
 
 End Module

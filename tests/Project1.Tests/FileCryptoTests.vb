@@ -1,0 +1,114 @@
+Public Class FileCryptoTests
+    Implements IDisposable
+
+    Private Const Key As String = "Secret-Key9"
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Folder, True)
+    End Sub
+
+    Private Function NewFile(ByVal Name As String, ByVal Content() As Byte) As String
+        NewFile = Path.Combine(Folder, Name)
+        File.WriteAllBytes(NewFile, Content)
+    End Function
+
+    Private Shared Function RandomBytes(ByVal Count As Integer) As Byte()
+        Dim Content(Count - 1) As Byte
+        Call New Random(7).NextBytes(Content)
+        Return Content
+    End Function
+
+    <Fact>
+    Public Sub FileCryptoRoundTripsOverTheSameFileThroughTheWindow()
+        Dim Content() As Byte = Text.Encoding.UTF8.GetBytes(String.Join(vbCrLf, Enumerable.Repeat("The quick brown fox jumps over the lazy dog, Grüße.", 300)))
+        Dim Source As String = NewFile("letter.txt", Content)
+        Dim Encoded As String = Path.Combine(Folder, "letter.ucc")
+        Using Window As New Project1.Form1()
+            Window.Show()
+            Window.txtKey.Text = Key
+            Window.txtPCC.Text = "my pcc"
+            Window.txtSource.Text = Source
+            Window.txtTarget.Text = Source
+            Window.cmdCrypto.PerformClick()
+            Assert.Equal(Encoded, Window.txtSource.Text)
+            Assert.Equal(Encoded, Window.txtTarget.Text)
+            Assert.False(File.Exists(Source))
+            Assert.True(New FileInfo(Encoded).Length < Content.Length)
+            Window.cmdCrypto.PerformClick()
+            Assert.Equal(Source, Window.txtSource.Text)
+            Assert.Equal(Source, Window.txtTarget.Text)
+            Assert.False(File.Exists(Encoded))
+            Assert.Equal(Content, File.ReadAllBytes(Source))
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData(20000, False)>
+    <InlineData(5000, True)>
+    Public Sub FileCryptoRoundTripsDataThatDoesNotCompress(ByVal Count As Integer, ByVal OneByteValue As Boolean)
+        Dim Content() As Byte = If(OneByteValue, Enumerable.Repeat(CByte(65), Count).ToArray(), RandomBytes(Count))
+        Dim Source As String = NewFile("data.bin", Content)
+        Dim Encoded As String = Project1.ULTRA.UltraFile(Source, Path.Combine(Folder, "out.dat"), Key, "")
+        Assert.Equal(0, Project1.ULTRA.UltraReturnValue)
+        Assert.Equal(Path.Combine(Folder, "out.ucc"), Encoded)
+        Assert.True(File.Exists(Source))
+        Dim Decoded As String = Project1.ULTRA.UltraFile(Encoded, Path.Combine(Folder, "back.dat"), Key, "")
+        Assert.Equal(0, Project1.ULTRA.UltraReturnValue)
+        Assert.Equal(Path.Combine(Folder, "back.bin"), Decoded)
+        Assert.Equal(Content, File.ReadAllBytes(Decoded))
+    End Sub
+
+    <Fact>
+    Public Sub FileErrorsWriteNothing()
+        Dim Encoded As String = Project1.ULTRA.UltraFile(NewFile("data.bin", RandomBytes(20000)), Path.Combine(Folder, "data.bin"), Key, "")
+        Dim Cases = New(Source As String, Key As String, Code As Short)() {
+            (Path.Combine(Folder, "missing.txt"), Key, 4),
+            (NewFile("empty.txt", New Byte() {}), Key, 6),
+            (Encoded, "Wrong-Key9", 23),
+            (NewFile("plain.ucc", RandomBytes(100)), Key, 20),
+            (Encoded, "abcd", 3)}
+        Dim Before() As String = Directory.GetFiles(Folder)
+        For Each c In Cases
+            Assert.Equal(c.Source, Project1.ULTRA.UltraFile(c.Source, Path.Combine(Folder, "out.txt"), c.Key, ""))
+            Assert.Equal(c.Code, Project1.ULTRA.UltraReturnValue)
+            Assert.EndsWith("(Error " & c.Code & ")", Project1.ULTRA.UltraReturnString)
+        Next
+        Assert.Equal(Before, Directory.GetFiles(Folder))
+    End Sub
+
+    <Fact>
+    Public Sub CancelStopsARunAndWritesNothing()
+        Dim Source As String = NewFile("big.bin", RandomBytes(3000000))
+        Dim Encoded As String = Project1.ULTRA.UltraFile(Source, Path.Combine(Folder, "big.ucc"), Key, "")
+        Dim Reported As New List(Of Short)
+        Using Window As New Project1.Form1(), Clicker As New Windows.Forms.Timer()
+            Window.Show()
+            Window.txtKey.Text = Key
+            ' Clicks Cancel once the run has locked the buttons, then closes the error message box.
+            AddHandler Clicker.Tick, Sub()
+                                         If Window.cmdCancelFile.Enabled Then
+                                             Window.cmdCancelFile.PerformClick()
+                                         ElseIf Windows.Forms.Application.OpenForms.Count > 1 Then
+                                             Reported.Add(Project1.ULTRA.UltraReturnValue)
+                                             Windows.Forms.Application.OpenForms(1).Close()
+                                         End If
+                                     End Sub
+            Clicker.Interval = 10
+            Clicker.Start()
+            For Each Name In {Source, Encoded}
+                Window.txtSource.Text = Name
+                Window.txtTarget.Text = Path.Combine(Folder, "out.bin")
+                Window.cmdCrypto.PerformClick()
+                Assert.True(Window.cmdCrypto.Enabled)
+                Assert.False(Window.cmdCancelFile.Enabled)
+            Next
+        End Using
+        Assert.Equal({11S, 21S}, Reported)
+        Assert.Equal({Source, Encoded}, Directory.GetFiles(Folder).OrderBy(Function(Name) Name))
+    End Sub
+End Class
