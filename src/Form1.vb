@@ -108,6 +108,17 @@ Partial Friend Class Form1
 		ULTRA.RandomFeed(X, Y)
 	End Sub
 	
+	Private Sub Frame_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Frame.MouseMove
+		' Maps the event as txtBox_MouseMove does, for the frame that raised it.
+		Dim Index As Short = Frame.GetIndex(eventSender)
+		Dim Button As Short = eventArgs.Button \ &H100000
+		Dim Shift As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000
+		Dim X As Single = VB6.PixelsToTwipsX(eventArgs.X)
+		Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
+		
+		Frame_MouseMove(Index, Button, Shift, X, Y)
+	End Sub
+	
 	Private Sub txtBox_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles txtBox.MouseMove
 		'+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
 		'- TO ENSURE FULL RANDOMIZATION OF THE LOWER LAYER PSEUDO CODE     - 

@@ -141,7 +141,19 @@ Public Function UltraText(ByVal aText As String, ByRef Key As String, ByRef PCC 
 End Function
 
 Private Sub UpdateStatus(ByVal sngPercent As Single)
-    'Place your update status code here...
+    'Draw the percentage as a bar from the left of picProgress, in its ForeColor
+    Dim Bar As Bitmap, OldBar As Image
+    With Form1.picProgress
+        Bar = New Bitmap(.ClientSize.Width, .ClientSize.Height)
+        Using Canvas As Graphics = Graphics.FromImage(Bar), Brush As New SolidBrush(.ForeColor)
+            Canvas.Clear(.BackColor)
+            Canvas.FillRectangle(Brush, 0, 0, CInt(.ClientSize.Width * sngPercent / 100), .ClientSize.Height)
+        End Using
+        OldBar = .Image
+        .Image = Bar
+        If OldBar IsNot Nothing Then OldBar.Dispose()
+        .Refresh()  'Draw at once: the loops only call DoEvents now and then
+    End With
 End Sub
 
 '################################################################################################
@@ -261,7 +273,7 @@ Public Sub EncodeByteArray(ByRef byteArray() As Byte)
                 Exit Sub
             End If
             'Must match the progress ratio settings at the begnning of this module
-            CurrProgress = CInt(I / MaxLen * PROGRESS_ENCHUFF + PROGRESS_CALCFREQ + PROGRESS_CALCCRC + PROGRESS_ENCRYPT)
+            CurrProgress = CInt(I / MaxLen * PROGRESS_ENCRYPT + PROGRESS_CALCFREQ + PROGRESS_CALCCRC + PROGRESS_ENCHUFF)
             If CurrProgress <> CurrProgresValue Then
                 CurrProgresValue = CurrProgress
                 UpdateStatus(CurrProgresValue)
@@ -387,7 +399,7 @@ Private Function EncodeFile(ByVal SourceFile As String, ByVal TargetFile As Stri
             System.Windows.Forms.Application.DoEvents()
             If AbortUltraRun = True Then Exit For
             'Must match the progress ratio settings at the begnning of this module
-            CurrProgress = CInt(I / FileSize * PROGRESS_ENCHUFF + PROGRESS_CALCFREQ + PROGRESS_CALCCRC + PROGRESS_ENCRYPT)
+            CurrProgress = CInt(I / FileSize * PROGRESS_ENCRYPT + PROGRESS_CALCFREQ + PROGRESS_CALCCRC + PROGRESS_ENCHUFF)
             If CurrProgress <> CurrProgresValue Then
                 CurrProgresValue = CurrProgress
                 UpdateStatus(CurrProgresValue)
@@ -1335,7 +1347,7 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
             System.Windows.Forms.Application.DoEvents()
             If AbortUltraRun = True Then Exit Sub
             'Must match the progress ratio settings at the begnning of this module
-            ProgressVal = CInt(Index / ByteLen * PROGRESS_DECRYPT + PROGRESS_DECHUFF)
+            ProgressVal = CInt(Index / ByteLen * PROGRESS_DECHUFF + PROGRESS_DECRYPT)
             If ProgressVal <> CurrProgresValue Then
                 CurrProgresValue = ProgressVal
                 UpdateStatus(CurrProgresValue)
@@ -1353,7 +1365,7 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
             System.Windows.Forms.Application.DoEvents()
             If AbortUltraRun = True Then Exit Sub
             'Must match the progress ratio settings at the begnning of this module
-            ProgressVal = CInt(I / CharCount * PROGRESS_DECRYPT + PROGRESS_CHECKCRC + PROGRESS_DECHUFF)
+            ProgressVal = CInt(I / CharCount * PROGRESS_CHECKCRC + PROGRESS_DECRYPT + PROGRESS_DECHUFF)
             If ProgressVal <> CurrProgresValue Then
                 CurrProgresValue = ProgressVal
                 UpdateStatus(CurrProgresValue)

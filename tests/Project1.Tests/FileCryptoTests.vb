@@ -93,9 +93,11 @@ Public Class FileCryptoTests
             AddHandler Clicker.Tick, Sub()
                                          If Window.cmdCancelFile.Enabled Then
                                              Window.cmdCancelFile.PerformClick()
-                                         ElseIf Windows.Forms.Application.OpenForms.Count > 1 Then
-                                             Reported.Add(Project1.ULTRA.UltraReturnValue)
-                                             Windows.Forms.Application.OpenForms(1).Close()
+                                         Else
+                                             For Each Box In Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form).Where(Function(Open) Not TypeOf Open Is Project1.Form1).ToList()
+                                                 Reported.Add(Project1.ULTRA.UltraReturnValue)
+                                                 Box.Close()
+                                             Next
                                          End If
                                      End Sub
             Clicker.Interval = 10
