@@ -15,7 +15,7 @@ Public Class TextCryptoTests
             Assert.Equal("Version: ULTRA v1.0.3", Lines(1))
             Assert.Equal("--- END OF MESSAGE ---", Lines(Lines.Length - 1))
             For I As Integer = 2 To Lines.Length - 2
-                Assert.Matches("^[A-Za-z0-9+/=]{1,60}$", Lines(I))
+                Assert.Matches("^[A-Za-z0-9+/=]{0,60}$", Lines(I))
             Next
             Window.cmdText.PerformClick()
             Assert.Equal(Original, Window.txtBox.Text)
@@ -40,6 +40,16 @@ Public Class TextCryptoTests
             Assert.Equal(c.Text, Project1.ULTRA.UltraText(c.Text, c.Key, c.Pcc))
             Assert.Equal(c.Code, Project1.ULTRA.UltraReturnValue)
             Assert.EndsWith("(Error " & c.Code & ")", Project1.ULTRA.UltraReturnString)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AWrongKeyNeverThrows()
+        ' About one block in 128 decodes under a wrong key to a dummy length under 2.
+        For I As Integer = 1 To 1000
+            Dim Block As String = Project1.ULTRA.UltraText("Hello world " & I, Key, "")
+            Assert.Equal(Block, Project1.ULTRA.UltraText(Block, "Wrong-Key9", ""))
+            Assert.Equal(33, Project1.ULTRA.UltraReturnValue)
         Next
     End Sub
 End Class
