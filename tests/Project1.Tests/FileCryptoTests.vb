@@ -113,4 +113,35 @@ Public Class FileCryptoTests
         Assert.Equal({11S, 21S}, Reported)
         Assert.Equal({Source, Encoded}, Directory.GetFiles(Folder).OrderBy(Function(Name) Name))
     End Sub
+
+    Private Shared Function BarWidth(ByVal Window As Project1.Form1) As Integer
+        Dim Bar As Bitmap = Window.picProgress.Image
+        If Bar Is Nothing Then Return 0
+        Return Enumerable.Range(0, Bar.Width).Count(Function(X) Bar.GetPixel(X, Bar.Height \ 2).ToArgb() = Window.picProgress.ForeColor.ToArgb())
+    End Function
+
+    <Fact>
+    Public Sub ProgressBarGrowsDuringARunAndEmptiesAtTheEnd()
+        Dim Content() As Byte = RandomBytes(3000000)
+        Dim Source As String = NewFile("big.bin", Content)
+        Dim Widths As New List(Of Integer)
+        ' ULTRA draws on the default instance, the window that the program runs.
+        Using Window As Project1.Form1 = Project1.My.MyProject.Forms.Form1, Sampler As New Timer()
+            AddHandler Sampler.Tick, Sub() Widths.Add(BarWidth(Window))
+            Sampler.Interval = 10
+            Sampler.Start()
+            Window.Show()
+            Window.txtKey.Text = Key
+            Window.txtSource.Text = Source
+            Window.txtTarget.Text = Source
+            For Each Run In {"encode", "decode"}
+                Widths.Clear()
+                Window.cmdCrypto.PerformClick()
+                Assert.True(Widths.Distinct().Count(Function(Width) Width > 0) > 1, Run)
+                Assert.Equal(Widths.OrderBy(Function(Width) Width), Widths)
+                Assert.Equal(0, BarWidth(Window))
+            Next
+        End Using
+        Assert.Equal(Content, File.ReadAllBytes(Source))
+    End Sub
 End Class
