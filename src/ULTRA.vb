@@ -673,6 +673,7 @@ Public Function EncodeString(ByRef TextIn As String, ByRef KeyString As String, 
     Dim bytesToEncrypt() As Byte
     bytesToEncrypt = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(TempStr, VbStrConv.None))  'We simply convert chars into bytes
     EncodeByteArray(bytesToEncrypt)
+    If AbortUltraRun = True Then UltraReturnValue = 11 : GoTo LAborted  'Return NO text and abort error value
     TempStr = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytesToEncrypt), VbStrConv.None)
 
     'Base64 the encrypted text
@@ -681,6 +682,8 @@ Public Function EncodeString(ByRef TextIn As String, ByRef KeyString As String, 
     'Add identification and version strings to text
     TempStr = TEXT_BEGIN & vbCrLf & TEXT_VERSION & vbCrLf & TempStr & vbCrLf & TEXT_END
     EncodeString = TempStr
+
+LAborted:
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     UpdateStatus(0)
 End Function
@@ -709,6 +712,7 @@ Public Function DecodeString(ByRef TextIn As String, ByRef KeyString As String, 
     Dim bytesToDecrypt() As Byte
     bytesToDecrypt = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(Temp1, VbStrConv.None))  'We simply convert chars into bytes
     DecodeByteArray(bytesToDecrypt)
+    If AbortUltraRun = True Then GoTo LErrExit
     Temp1 = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytesToDecrypt), VbStrConv.None)
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
@@ -724,6 +728,7 @@ Public Function DecodeString(ByRef TextIn As String, ByRef KeyString As String, 
     If Asc(Mid(Temp1, Len(Temp1) - 1, 1)) = bytCalc1 And Asc(Mid(Temp1, Len(Temp1), 1)) = bytCalc2 Then
         Temp1 = Mid(Temp1, Lng1 + 1, Len(Temp1) - 2 - Lng1)
         Temp1 = HuffDecodeString(Temp1)
+        If AbortUltraRun = True Then GoTo LErrExit
     Else
         GoTo LErrExit
     End If
@@ -734,6 +739,7 @@ Public Function DecodeString(ByRef TextIn As String, ByRef KeyString As String, 
 LErrExit:
     Temp1 = ""
     UltraReturnValue = 33
+    If AbortUltraRun = True Then UltraReturnValue = 21
     UpdateStatus(0)
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 

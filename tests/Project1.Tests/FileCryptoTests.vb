@@ -81,27 +81,30 @@ Public Class FileCryptoTests
         Assert.Equal(Before, Directory.GetFiles(Folder))
     End Sub
 
+    ' Clicks Cancel once a run has locked the buttons, then notes the code and closes the error message box.
+    Private Shared Function Canceller(ByVal Cancel As Button, ByVal Reported As List(Of Short)) As Timer
+        Canceller = New Timer() With {.Interval = 10}
+        AddHandler Canceller.Tick, Sub()
+                                       If Cancel.Enabled Then
+                                           Cancel.PerformClick()
+                                       Else
+                                           For Each Box In Application.OpenForms.OfType(Of Form).Where(Function(Open) Not TypeOf Open Is Project1.Form1).ToList()
+                                               Reported.Add(Project1.ULTRA.UltraReturnValue)
+                                               Box.Close()
+                                           Next
+                                       End If
+                                   End Sub
+        Canceller.Start()
+    End Function
+
     <Fact>
     Public Sub CancelStopsARunAndWritesNothing()
         Dim Source As String = NewFile("big.bin", RandomBytes(3000000))
         Dim Encoded As String = Project1.ULTRA.UltraFile(Source, Path.Combine(Folder, "big.ucc"), Key, "")
         Dim Reported As New List(Of Short)
-        Using Window As New Project1.Form1(), Clicker As New Windows.Forms.Timer()
+        Using Window As New Project1.Form1(), Clicker As Timer = Canceller(Window.cmdCancelFile, Reported)
             Window.Show()
             Window.txtKey.Text = Key
-            ' Clicks Cancel once the run has locked the buttons, then closes the error message box.
-            AddHandler Clicker.Tick, Sub()
-                                         If Window.cmdCancelFile.Enabled Then
-                                             Window.cmdCancelFile.PerformClick()
-                                         Else
-                                             For Each Box In Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form).Where(Function(Open) Not TypeOf Open Is Project1.Form1).ToList()
-                                                 Reported.Add(Project1.ULTRA.UltraReturnValue)
-                                                 Box.Close()
-                                             Next
-                                         End If
-                                     End Sub
-            Clicker.Interval = 10
-            Clicker.Start()
             For Each Name In {Source, Encoded}
                 Window.txtSource.Text = Name
                 Window.txtTarget.Text = Path.Combine(Folder, "out.bin")
@@ -112,6 +115,25 @@ Public Class FileCryptoTests
         End Using
         Assert.Equal({11S, 21S}, Reported)
         Assert.Equal({Source, Encoded}, Directory.GetFiles(Folder).OrderBy(Function(Name) Name))
+    End Sub
+
+    <Fact>
+    Public Sub CancelDuringTextCryptoKeepsTheText()
+        Dim Original As String = String.Join(vbCrLf, Enumerable.Range(1, 20000).Select(Function(I) "Line " & I))
+        Dim Block As String = Project1.ULTRA.UltraText(Original, Key, "")
+        Dim Reported As New List(Of Short)
+        Using Window As New Project1.Form1(), Clicker As Timer = Canceller(Window.cmdCancelText, Reported)
+            Window.Show()
+            Window.txtKey.Text = Key
+            For Each Shown In {Original, Block}
+                Window.txtBox.Text = Shown
+                Window.cmdText.PerformClick()
+                Assert.Equal(Shown, Window.txtBox.Text)
+                Assert.True(Window.cmdText.Enabled)
+                Assert.False(Window.cmdCancelText.Enabled)
+            Next
+        End Using
+        Assert.Equal({11S, 21S}, Reported)
     End Sub
 
     Private Shared Function BarWidth(ByVal Window As Project1.Form1) As Integer
