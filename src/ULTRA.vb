@@ -518,6 +518,7 @@ Private Function DecodeFile(ByVal SourceFile As String, ByVal TargetFile As Stri
         End If
         sPos = sPos + 1
     Loop While I2 <> 0  'Filename is null-terminated
+    If InStr(FileName, "\") > 0 Or InStr(FileName, "/") > 0 Then GoTo StructureError  'The extension must keep the file in its folder
     If FileName <> "" Then FileName = "." & FileName  'put a period before extension
     Length3 = Len(FILE_VERSION) + Length2 + sPos  'Points to actual file content
 

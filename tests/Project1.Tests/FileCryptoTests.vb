@@ -63,6 +63,18 @@ Public Class FileCryptoTests
         Assert.Equal(Content, File.ReadAllBytes(Decoded))
     End Sub
 
+    ' Turns the stored extension "bin" of Encoded into "/../x", which names a file one folder up from the target.
+    Private Function ClimbingFile(ByVal Encoded As String) As String
+        Dim Content() As Byte = File.ReadAllBytes(Encoded)
+        Dim Tail() As Byte = Content.Skip(30).ToArray()
+        Project1.ULTRA.SetKey(Key, "")
+        Project1.ULTRA.DecodeByteArray(Tail)
+        Tail = Tail.Take(Tail(0)).Concat(Text.Encoding.ASCII.GetBytes("/../x")).Concat(Tail.Skip(Tail(0) + 3)).ToArray()
+        Project1.ULTRA.SetKey(Key, "")
+        Project1.ULTRA.EncodeByteArray(Tail)
+        Return NewFile("climbing.ucc", Content.Take(30).Concat(Tail).ToArray())
+    End Function
+
     <Fact>
     Public Sub FileErrorsWriteNothing()
         Dim Encoded As String = Project1.ULTRA.UltraFile(NewFile("data.bin", RandomBytes(20000)), Path.Combine(Folder, "data.bin"), Key, "")
@@ -71,6 +83,7 @@ Public Class FileCryptoTests
             (NewFile("empty.txt", New Byte() {}), Key, 6),
             (Encoded, "Wrong-Key9", 23),
             (NewFile("plain.ucc", RandomBytes(100)), Key, 20),
+            (ClimbingFile(Encoded), Key, 23),
             (Encoded, "abcd", 3)}
         Dim Before() As String = Directory.GetFiles(Folder)
         For Each c In Cases
