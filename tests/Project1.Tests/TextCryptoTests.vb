@@ -33,6 +33,8 @@ Public Class TextCryptoTests
             (Original, "abcabc", "", 3),
             (Block, "Wrong-Key9", "pcc", 33),
             (Block, Key, "other", 33),
+            (Block, "Secret-Wxyz", "pcc", 33),
+            (Block, Key, "pcX", 33),
             (Lines(0) & vbCrLf & Lines(1) & vbCrLf & Body, Key, "pcc", 30),
             (Lines(1) & vbCrLf & Body & vbCrLf & Lines(Lines.Length - 1), Key, "pcc", 30),
             (Block.Replace("v1.0.3", "v9.9.9"), Key, "pcc", 10)}
