@@ -593,6 +593,7 @@ ExitSub:
     Exit Function
 
 ErrExit:
+    FileClose(fopen)
     UpdateStatus(0)
     UltraReturnValue = 22
     FileErrDescription = Err.Description
@@ -600,6 +601,7 @@ ErrExit:
     Exit Function
 
 ErrExit2:
+    FileClose(fopen)
     UpdateStatus(0)
     UltraReturnValue = 22
     FileErrDescription = Err.Description
@@ -1225,6 +1227,8 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     '##########################################################################
     If byteArray(0) <> Asc("H") Or byteArray(1) <> Asc("E") Or byteArray(3) <> 13 Then
         'No HE identification found
+        Err.Raise(vbObjectError, "HuffmanDecode()", _
+        "The data either was not compressed with HE3 or is corrupt (identification string not found)")
     ElseIf byteArray(2) = Asc("0") Then
         '*************************************************************************
         '***** CASE:  NO COMPRESSION
