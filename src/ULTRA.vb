@@ -1921,6 +1921,7 @@ Public Function GetFileExt(ByRef strFile As String) As String
                                    'lngExt stores the position of the period 
     For lngTMP = 1 To Len(strFile)
         If Mid(strFile, lngTMP, 1) = "." Then lngExt = lngTMP
+        If Mid(strFile, lngTMP, 1) = "\" Or Mid(strFile, lngTMP, 1) = "/" Then lngExt = 0  'A period before the file name is no extension
     Next lngTMP
     If lngExt = Len(strFile) Then lngExt = 0 'No extension was present
     'Does not necessarily mean that there is no extension, just that
@@ -1964,6 +1965,7 @@ Public Function CutFileExt(ByRef strFile As String) As String
 
     For lngTMP = 1 To Len(strFile)
         If Mid(strFile, lngTMP, 1) = "." Then lngExt = lngTMP
+        If Mid(strFile, lngTMP, 1) = "\" Or Mid(strFile, lngTMP, 1) = "/" Then lngExt = 0  'A period before the file name is no extension
     Next lngTMP
 
     'No extension present?
