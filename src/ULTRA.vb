@@ -174,7 +174,7 @@ Public Sub SetKey(ByVal aKey As String, ByVal aPCC As String)
 
     'Prepare first session key 1
     KeyLen = Len(aKey)
-    KeyBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(aKey, VbStrConv.None))  'Convert key into bytes
+    KeyBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(aKey)  'Convert key into bytes
 
     For I = 0 To PR1 - 1
         K1(I) = I
@@ -207,7 +207,7 @@ Public Sub SetKey(ByVal aKey As String, ByVal aPCC As String)
 
     'Alter session key 2 with personal crypto code
     PCCLen = Len(aPCC)
-    PCCBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(aPCC, VbStrConv.None))  'Convert PCC into bytes
+    PCCBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(aPCC)  'Convert PCC into bytes
     If PCCLen > 0 Then
         For I = 0 To 22
             T2(I) = T2(I) Xor PCCBytes(I Mod PCCLen)
@@ -372,7 +372,7 @@ Private Function EncodeFile(ByVal SourceFile As String, ByVal TargetFile As Stri
     HuffEncodeByte(FileContent, UBound(FileContent) + 1)
     If AbortUltraRun = True Then GoTo NoWritingToFile
 
-    FileIdentBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(FILE_VERSION, VbStrConv.None))
+    FileIdentBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(FILE_VERSION)
 
     'Prepare filename and extension for encoding
     FileName = RandomDummy()
@@ -384,7 +384,7 @@ Private Function EncodeFile(ByVal SourceFile As String, ByVal TargetFile As Stri
     'Set key for algo and encode filename string
     SetKey(Key, PCC)
     Dim FileNameBytes() As Byte
-    FileNameBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(FileName, VbStrConv.None))
+    FileNameBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(FileName)
     For I = 0 To UBound(FileNameBytes)
         FileNameBytes(I) = EncodeByte(FileNameBytes(I))
     Next
@@ -632,7 +632,7 @@ Public Function CheckUltraFile(ByVal Source As String) As Short
     FileClose(fopen)
 
     'Convert bytes to string and check against the File Identification String
-    FileIdentString = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(FileIdentifier), VbStrConv.None)
+    FileIdentString = System.Text.Encoding.GetEncoding(1252).GetString(FileIdentifier)
 
     If FileIdentString = FILE_VERSION Then
         'Now we can take a very calculated guess
@@ -674,10 +674,10 @@ Public Function EncodeString(ByRef TextIn As String, ByRef KeyString As String, 
     'Encrypt the text
     'The string must first be converted into a bytearray to make sure all characters are converted
     Dim bytesToEncrypt() As Byte
-    bytesToEncrypt = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(TempStr, VbStrConv.None))  'We simply convert chars into bytes
+    bytesToEncrypt = System.Text.Encoding.GetEncoding(1252).GetBytes(TempStr)  'We simply convert chars into bytes
     EncodeByteArray(bytesToEncrypt)
     If AbortUltraRun = True Then UltraReturnValue = 11 : GoTo LAborted  'Return NO text and abort error value
-    TempStr = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytesToEncrypt), VbStrConv.None)
+    TempStr = System.Text.Encoding.GetEncoding(1252).GetString(bytesToEncrypt)
 
     'Base64 the encrypted text
     TempStr = EncodeStr64(TempStr, TEXT_MAXPERLINE)
@@ -713,10 +713,10 @@ Public Function DecodeString(ByRef TextIn As String, ByRef KeyString As String, 
 
     'Decrypt the text
     Dim bytesToDecrypt() As Byte
-    bytesToDecrypt = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(Temp1, VbStrConv.None))  'We simply convert chars into bytes
+    bytesToDecrypt = System.Text.Encoding.GetEncoding(1252).GetBytes(Temp1)  'We simply convert chars into bytes
     DecodeByteArray(bytesToDecrypt)
     If AbortUltraRun = True Then GoTo LErrExit
-    Temp1 = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytesToDecrypt), VbStrConv.None)
+    Temp1 = System.Text.Encoding.GetEncoding(1252).GetString(bytesToDecrypt)
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
     'Verify encoded data before returning original text
@@ -869,9 +869,9 @@ End Sub
 '#################################################################
 Private Function HuffDecodeString(ByRef Text As String) As String
     Dim TextBytes() As Byte
-    TextBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(Text, VbStrConv.None)) 'Convert string to byte array
+    TextBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(Text) 'Convert string to byte array
     HuffDecodeByte(TextBytes, Len(Text))
-    HuffDecodeString = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(TextBytes), VbStrConv.None)
+    HuffDecodeString = System.Text.Encoding.GetEncoding(1252).GetString(TextBytes)
 End Function
 
 '#################################################################
@@ -882,9 +882,9 @@ End Function
 '#################################################################
 Private Function HuffEncodeString(ByRef Text As String) As String
     Dim TextBytes() As Byte
-    TextBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(StrConv(Text, VbStrConv.None)) 'Convert string to byte array
+    TextBytes = System.Text.Encoding.GetEncoding(1252).GetBytes(Text) 'Convert string to byte array
     HuffEncodeByte(TextBytes, Len(Text))
-    HuffEncodeString = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(TextBytes), VbStrConv.None)
+    HuffEncodeString = System.Text.Encoding.GetEncoding(1252).GetString(TextBytes)
 End Function
 
 '#################################################################
@@ -1560,7 +1560,7 @@ Private Function EncodeStr64(ByRef encString As String, ByVal MaxPerLine As Shor
             End If
         Next lngTMP
         'Get string from bytCalc()
-        EncodeStr64 = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytCalc), VbStrConv.None)
+        EncodeStr64 = System.Text.Encoding.GetEncoding(1252).GetString(bytCalc)
     End If
 
     'Now, deal with remaining (1 or 2 chars)
@@ -1578,7 +1578,7 @@ Private Function EncodeStr64(ByRef encString As String, ByVal MaxPerLine As Shor
             'Encode quantum
             EncodeQuantumB(bytQuantum)
             'Get string from the last Base64 quantum
-            strSnippet = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytQuantum), VbStrConv.None)
+            strSnippet = System.Text.Encoding.GetEncoding(1252).GetString(bytQuantum)
             'Replace the filler bytes with padding chars
             strSnippet = Left(strSnippet, 2) & "=="
         Case 2
@@ -1591,7 +1591,7 @@ Private Function EncodeStr64(ByRef encString As String, ByVal MaxPerLine As Shor
             'Encode quantum
             EncodeQuantumB(bytQuantum)
             'Get string from the last Base64 quantum
-            strSnippet = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytQuantum), VbStrConv.None)
+            strSnippet = System.Text.Encoding.GetEncoding(1252).GetString(bytQuantum)
             'Replace the filler byte with a padding char
             strSnippet = Left(strSnippet, 3) & "="
     End Select
@@ -1649,7 +1649,7 @@ Private Function DecodeStr64(ByRef decString As String) As String
     Next CharPos
 
     'Make sure the length of the destination strings matches the length of the source string
-    DecodeStr64 = StrConv(System.Text.Encoding.GetEncoding(1252).GetString(bytDestin), VbStrConv.None)
+    DecodeStr64 = System.Text.Encoding.GetEncoding(1252).GetString(bytDestin)
     DecodeStr64 = Left(DecodeStr64, intCounter)
 End Function
 
