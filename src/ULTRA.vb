@@ -924,7 +924,7 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
 
     Dim Node(0 To 511) As HUFFMANTREE, CharValue(0 To 255) As byteArray, bytes As byteArray, BytesNeeded As Integer
     Dim FreqArray(0 To 255) As Integer, chars() As Byte, bitReverse(0 To 7) As Byte
-    Dim I As Integer, Char_Renamed As Integer
+    Dim I As Integer, CharCode As Integer
     Dim J As Integer, HighValue1 As Integer, HighValue2 As Integer
     Dim NodeIndex As Integer, NodesCount As Short, IndexHigh1 As Integer, IndexHigh2 As Integer
     Dim ByteCount As Integer, bit As Byte, CurByte As Byte, ByteIndex As Integer
@@ -1139,10 +1139,10 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     '##########################################################################
     bit = 0 : CurByte = 0
 
-    For Char_Renamed = 0 To 255
-        If CharValue(Char_Renamed).Count > 0 Then
-            For ByteCount = 0 To CharValue(Char_Renamed).Count - 1
-                If CharValue(Char_Renamed).Data(ByteCount) Then CurByte = CurByte + bitReverse(bit)
+    For CharCode = 0 To 255
+        If CharValue(CharCode).Count > 0 Then
+            For ByteCount = 0 To CharValue(CharCode).Count - 1
+                If CharValue(CharCode).Data(ByteCount) Then CurByte = CurByte + bitReverse(bit)
                 bit = bit + 1
                 If bit = 8 Then
                     chars(ByteIndex) = CurByte
@@ -1167,10 +1167,10 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     ByteCount = 0 : bit = 0
 
     For I = 0 To ByteLen - 1
-        Char_Renamed = byteArray(I)
+        CharCode = byteArray(I)
         ' Convert Char to bit array
-        For J = 0 To CharValue(Char_Renamed).Count - 1
-            If CharValue(Char_Renamed).Data(J) = 1 Then ByteCount = ByteCount + bitReverse(bit)
+        For J = 0 To CharValue(CharCode).Count - 1
+            If CharValue(CharCode).Data(J) = 1 Then ByteCount = ByteCount + bitReverse(bit)
             bit = bit + 1
             If bit = 8 Then
                 chars(ByteIndex) = ByteCount
@@ -1214,9 +1214,9 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     Dim NumberOfChars As Short
 
     Dim bitReverse(0 To 7) As Byte
-    Dim I As Integer, J As Integer, Char_Renamed As Integer, CurrentBit As Byte, byteCount As Short
+    Dim I As Integer, J As Integer, CharCode As Integer, CurrentBit As Byte, byteCount As Short
     Dim ReadBuf() As Byte
-    Dim byteArray2(255) As byteArray
+    Dim CharValue(255) As byteArray
     Const ProgressRefresh As Short = 10000
     Dim ProgressVal As Short
 
@@ -1271,11 +1271,11 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     NumberOfChars = BitConverter.ToInt16(byteArray, Index - 1)  ' Get number of characters in the tree
     Index = Index + 2
     For I = 1 To NumberOfChars
-        Char_Renamed = byteArray(Index - 1)
+        CharCode = byteArray(Index - 1)
         Index = Index + 1
-        byteArray2(Char_Renamed).Count = byteArray(Index - 1)
+        CharValue(CharCode).Count = byteArray(Index - 1)
         Index = Index + 1
-        ReDim byteArray2(Char_Renamed).Data(0 To byteArray2(Char_Renamed).Count - 1)
+        ReDim CharValue(CharCode).Data(0 To CharValue(CharCode).Count - 1)
     Next I
 
     bitReverse(0) = 1
@@ -1293,10 +1293,10 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     byteCount = 0
 
     For I = 0 To 255
-        If byteArray2(I).Count > 0 Then
-            For J = 0 To byteArray2(I).Count - 1
+        If CharValue(I).Count > 0 Then
+            For J = 0 To CharValue(I).Count - 1
                 If (CurrentBit And bitReverse(byteCount)) Then
-                    byteArray2(I).Data(J) = 1
+                    CharValue(I).Data(J) = 1
                 End If
                 byteCount = byteCount + 1
                 If byteCount = 8 Then
@@ -1318,7 +1318,7 @@ Private Sub HuffDecodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
 
     For I = 0 To 255
         ' Create a Huffman tree
-        CreateTree(Node, NodesCount, I, byteArray2(I))
+        CreateTree(Node, NodesCount, I, CharValue(I))
     Next
 
     '##########################################################################
@@ -1437,11 +1437,11 @@ End Sub
 '#  Parameters: Nodes() is an array of nodes containing
 '#              all huffmantree information
 '#              NodesCount is the number of nodes in the array
-'#              Char is the character to look up
+'#              CharCode is the character to look up
 '#              bytes is the bytearray including the bitsequency
 '#              content & bitlengths for the char.
 '#################################################################
-Private Sub CreateTree(ByRef Nodes() As HUFFMANTREE, ByRef NodesCount As Integer, ByRef Char_Renamed As Integer, ByRef bytes As byteArray)
+Private Sub CreateTree(ByRef Nodes() As HUFFMANTREE, ByRef NodesCount As Integer, ByRef CharCode As Integer, ByRef bytes As byteArray)
     Dim CurrentNode As Integer, I As Short
     CurrentNode = 0
     For I = 0 To bytes.Count - 1
@@ -1470,7 +1470,7 @@ Private Sub CreateTree(ByRef Nodes() As HUFFMANTREE, ByRef NodesCount As Integer
             Stop
         End If
     Next
-    Nodes(CurrentNode).Value = Char_Renamed
+    Nodes(CurrentNode).Value = CharCode
 End Sub
 
 '#################################################################
