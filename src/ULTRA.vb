@@ -343,8 +343,8 @@ End Function
 '#
 '#  SourceFile: File to encrypt (name of file and path
 '#  TargetFile: Destination file (may be the same as SourceFile)
-'#     KeyString: Encryption key
-'#     PCCString: Personal Crypto Code
+'#         Key: Encryption key
+'#         PCC: Personal Crypto Code
 '################################################################################################
 Private Function EncodeFile(ByVal SourceFile As String, ByVal TargetFile As String, ByVal Key As String, ByVal PCC As String) As String
     Dim fopen As Short, FileContent As Byte(), FileName As String
@@ -472,8 +472,8 @@ End Function
 '#
 '#  SourceFile: Full path of file to decrypt
 '#  TargetFile: Destination file (may be the same as SourceFile)
-'#         KeyString: The key to be used for decryption
-'#         PCCString: The Personal Crypto Code to use for decryption
+'#         Key: The key to be used for decryption
+'#         PCC: The Personal Crypto Code to use for decryption
 '################################################################################################
 Private Function DecodeFile(ByVal SourceFile As String, ByVal TargetFile As String, ByVal Key As String, ByVal PCC As String) As String
     Dim fopen As Short
@@ -651,7 +651,7 @@ End Function
 '#  Compresses and encrypts a string and adds version and identification strings.
 '################################################################################################
 Public Function EncodeString(ByRef TextIn As String, ByRef KeyString As String, _
-                   ByRef PCMstring As String) As String
+                   ByRef PCCString As String) As String
     Dim TempStr As String, DummyStr As String, bytCRC_1 As Byte
     Dim bytCRC_2 As Byte
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -669,7 +669,7 @@ Public Function EncodeString(ByRef TextIn As String, ByRef KeyString As String, 
     TempStr = DummyStr & TempStr & Chr(bytCRC_1) & Chr(bytCRC_2)
 
     'Set the key and PCC
-    SetKey(KeyString, PCMstring)
+    SetKey(KeyString, PCCString)
 
     'Encrypt the text
     'The string must first be converted into a bytearray to make sure all characters are converted
@@ -696,7 +696,7 @@ End Function
 '#  Decompresses and decrypts an UCC string
 '################################################################################################
 Public Function DecodeString(ByRef TextIn As String, ByRef KeyString As String, _
-                  ByRef PCMstring As String) As String
+                  ByRef PCCString As String) As String
     Dim Lng1 As Short, Lng2 As Short, Temp1 As String, Temp2 As String, bytCalc2 As Byte
     Dim bytCalc1 As Byte
     CurrProgresValue = 0
@@ -709,7 +709,7 @@ Public Function DecodeString(ByRef TextIn As String, ByRef KeyString As String, 
     Temp1 = DecodeStr64(Temp1)
 
     'Set the key and PCC
-    SetKey(KeyString, PCMstring)
+    SetKey(KeyString, PCCString)
 
     'Decrypt the text
     Dim bytesToDecrypt() As Byte
