@@ -791,58 +791,58 @@ End Function
 '#  Builds an encrypted random length string and returns it
 '##############################################################
 Private Function RandomDummy() As String
-    Dim Wert2, I, II, Wert1 As Short, [cChar] As Byte
+    Dim DummyLen, I, SeedPos, J As Short, bytChar As Byte
     Dim KeyString As String
 
     Randomize()
     RandomDummy = ""
 
     'Pick a length between 32 and 255 (this will be the 2 check bytes and the maximum length of the decryption key
-    Wert2 = Int(224 * Rnd()) + 32
+    DummyLen = Int(224 * Rnd()) + 32
 
-    'Now we need a "Wert1" number based on the initial seed key
+    'Now we need a "DummyLen" number based on the initial seed key
     If Len(SeedString) > 0 Then
         For I = 1 To Len(SeedString)
-            Wert2 = Wert2 Xor Asc(Mid(SeedString, I, 1))
+            DummyLen = DummyLen Xor Asc(Mid(SeedString, I, 1))
         Next I
     End If
-    Do While Wert2 > 255
-        Wert2 = Wert2 - 224
+    Do While DummyLen > 255
+        DummyLen = DummyLen - 224
     Loop
-    If Wert2 < 32 Then Wert2 = Wert2 + 224
+    If DummyLen < 32 Then DummyLen = DummyLen + 224
 
     'Start off by adding non-encrypted data
-    For I = 1 To Wert2 - 1
+    For I = 1 To DummyLen - 1
         RandomDummy = RandomDummy & Chr(Int(256 * Rnd()))
     Next I
 
-    II = 1
+    SeedPos = 1
     'Then the rest is encrypted
     For I = 1 To 16  'The max key length is 16, so quit after that...
         KeyString = ""
         'First make a random key
-        For Wert1 = 1 To 16
-            [cChar] = Int(256 * Rnd())
-            If Len(SeedString) > 0 Then [cChar] = [cChar] Xor Asc(Mid(SeedString, II, 1))
-            II = II + 1
-            If II > Len(SeedString) Then II = 1
-            KeyString = KeyString & Chr([cChar])
+        For J = 1 To 16
+            bytChar = Int(256 * Rnd())
+            If Len(SeedString) > 0 Then bytChar = bytChar Xor Asc(Mid(SeedString, SeedPos, 1))
+            SeedPos = SeedPos + 1
+            If SeedPos > Len(SeedString) Then SeedPos = 1
+            KeyString = KeyString & Chr(bytChar)
         Next
         SetKey(KeyString, "")
         'Then encrypt the remaining data in part
-        For Wert1 = 1 To Len(RandomDummy)
-            [cChar] = Asc(Mid(RandomDummy, Wert1, 1))
+        For J = 1 To Len(RandomDummy)
+            bytChar = Asc(Mid(RandomDummy, J, 1))
             If I Mod 3 = 0 Then
-                [cChar] = DecodeByte([cChar])
+                bytChar = DecodeByte(bytChar)
             Else
-                [cChar] = EncodeByte([cChar])
+                bytChar = EncodeByte(bytChar)
             End If
-            Mid(RandomDummy, Wert1, 1) = Chr([cChar])
+            Mid(RandomDummy, J, 1) = Chr(bytChar)
         Next
     Next I
 
     'Now add lenght check byte last in string
-    RandomDummy = Chr(Wert2) & RandomDummy
+    RandomDummy = Chr(DummyLen) & RandomDummy
 End Function
 
 '################################################################################################
