@@ -479,7 +479,7 @@ Private Function DecodeFile(ByVal SourceFile As String, ByVal TargetFile As Stri
     Dim fopen As Short
     Dim FileSize, I As Integer
     Dim bytCRC1, bytCRC2, bytCalc1, bytCalc2 As Byte 'The fields of the decoded file CRC
-    Dim FileContent() As Byte, FileName As String, Length2 As Short, Length3 As Short
+    Dim FileContent() As Byte, FileName As String, DummyLen As Short, DataPos As Short
     Dim ProgressRefresh As Short, CurrProgress As Short
     ProgressRefresh = 5000
     AbortUltraRun = False
@@ -498,36 +498,36 @@ Private Function DecodeFile(ByVal SourceFile As String, ByVal TargetFile As Stri
     SetKey(Key, PCC)
 
     'Get encoded filename
-    'Length3: length of filename, Length2: length of extension
-    Length3 = Len(FILE_VERSION)  'Points to begining of encrypted filename
-    Length2 = DecodeByte(FileContent(Length3))  'The next byte contains length of extension
-    If Length3 + Length2 > UBound(FileContent) Then GoTo StructureError
-    Dim I2 As Byte
-    For I = 2 To Length2  'extension may only be 255 chars
-        I2 = DecodeByte(FileContent(Length3 + I - 1))
-        If I = Length2 - 1 Then bytCRC1 = I2
-        If I = Length2 Then bytCRC2 = I2
+    'DataPos: position in the file, DummyLen: length of the random dummy before the extension
+    DataPos = Len(FILE_VERSION)  'Points to begining of encrypted filename
+    DummyLen = DecodeByte(FileContent(DataPos))  'The dummy's first byte holds its length
+    If DataPos + DummyLen > UBound(FileContent) Then GoTo StructureError
+    Dim bytChar As Byte
+    For I = 2 To DummyLen  'the dummy may only be 255 chars
+        bytChar = DecodeByte(FileContent(DataPos + I - 1))
+        If I = DummyLen - 1 Then bytCRC1 = bytChar
+        If I = DummyLen Then bytCRC2 = bytChar
     Next
-    Length3 = Len(FILE_VERSION) + Length2  'Points to begining of actual filename
+    DataPos = Len(FILE_VERSION) + DummyLen  'Points to begining of actual filename
     Dim sPos As Short
     FileName = ""
     Do
-        I2 = DecodeByte(FileContent(Length3 + sPos))
-        If I2 <> 0 Then  'names cannot contain null chars
-            FileName = FileName & Chr(I2)
+        bytChar = DecodeByte(FileContent(DataPos + sPos))
+        If bytChar <> 0 Then  'names cannot contain null chars
+            FileName = FileName & Chr(bytChar)
         End If
         sPos = sPos + 1
-    Loop While I2 <> 0  'Filename is null-terminated
+    Loop While bytChar <> 0  'Filename is null-terminated
     If InStr(FileName, "\") > 0 Or InStr(FileName, "/") > 0 Then GoTo StructureError  'The extension must keep the file in its folder
     If FileName <> "" Then FileName = "." & FileName  'put a period before extension
-    Length3 = Len(FILE_VERSION) + Length2 + sPos  'Points to actual file content
+    DataPos = Len(FILE_VERSION) + DummyLen + sPos  'Points to actual file content
 
     'Decrypt file
     CurrProgresValue = 0
-    FileSize = UBound(FileContent) - Length3 - 2  '2 is for the CRC bytes at EOF
+    FileSize = UBound(FileContent) - DataPos - 2  '2 is for the CRC bytes at EOF
     For I = 0 To FileSize
         'Now start on the rest of the data
-        FileContent(I) = DecodeByte(FileContent(I + Length3))  'Decode a single byte at a time
+        FileContent(I) = DecodeByte(FileContent(I + DataPos))  'Decode a single byte at a time
 
         If (I Mod ProgressRefresh) = 0 Then
             'Update progress and poll for Abort click
@@ -557,7 +557,7 @@ Private Function DecodeFile(ByVal SourceFile As String, ByVal TargetFile As Stri
     'If this far, we have an UCC file structure, but the file itself may still be corrupt...
 
     'Now we can start decompressing the file
-    ReDim Preserve FileContent(UBound(FileContent) - Length3 - 2)
+    ReDim Preserve FileContent(UBound(FileContent) - DataPos - 2)
     HuffDecodeByte(FileContent, UBound(FileContent) + 1)
     If AbortUltraRun = True Then GoTo ExitSub
     If UltraReturnValue <> 0 Then GoTo ExitSub  'CRC error found during Huffman decoding
