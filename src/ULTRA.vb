@@ -51,9 +51,9 @@ Const PR3 As Short = 181
 
 Dim FileErrDescription As String
 
-Dim K1(462) As Short
-Dim K2(250) As Short
-Dim K3(180) As Short
+Dim K1(PR1 - 1) As Short
+Dim K2(PR2 - 1) As Short
+Dim K3(PR3 - 1) As Short
 Dim aDecTab(255) As Short
 Dim aEncTab(63) As Byte
 
