@@ -657,8 +657,7 @@ Public Function EncodeString(ByRef TextIn As String, ByRef KeyString As String, 
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
     AbortUltraRun = False  'reset abort run flag
 
-    TempStr = TextIn
-    TempStr = HuffEncodeString(TempStr)  'Start off by compressing text or file
+    TempStr = HuffEncodeString(TextIn)  'Start off by compressing text or file
 
     'Create a dummy string to use as checksum
     DummyStr = RandomDummy()
@@ -1416,7 +1415,7 @@ Private Sub CreateBitSequences(ByRef Nodes() As HUFFMANTREE, ByVal NodeIndex As 
             bytesCopy = bytes
             bytesCopy.Data(bytesCopy.Count) = 0  ' Store left node as 0 at appropriate bit
             bytesCopy.Count = bytesCopy.Count + 1 ' Increase bit count
-            CreateBitSequences(Nodes, CShort(Nodes(NodeIndex).LeftNode), bytesCopy, CharValue)
+            CreateBitSequences(Nodes, Nodes(NodeIndex).LeftNode, bytesCopy, CharValue)
         End If
 
         If Nodes(NodeIndex).RightNode > -1 Then
@@ -1424,7 +1423,7 @@ Private Sub CreateBitSequences(ByRef Nodes() As HUFFMANTREE, ByVal NodeIndex As 
             bytesCopy = bytes
             bytesCopy.Data(bytesCopy.Count) = 1  ' Store right node as 1
             bytesCopy.Count = bytesCopy.Count + 1 ' Increase bit count
-            CreateBitSequences(Nodes, CShort(Nodes(NodeIndex).RightNode), bytesCopy, CharValue)
+            CreateBitSequences(Nodes, Nodes(NodeIndex).RightNode, bytesCopy, CharValue)
         End If
     End If
 End Sub
@@ -1606,14 +1605,13 @@ End Function
 '#  string.
 '#################################################################
 Private Function DecodeStr64(ByRef decString As String) As String
-    Dim bytDestin() As Byte, bytAddress As Integer, lngLenChar As Integer
+    Dim bytDestin() As Byte, lngLenChar As Integer
     Dim bytDecoded(3) As Byte, bytQuote As Short, bytTMP As Short, intCounter As Integer
     Dim CharPos As Integer
     lngLenChar = Len(decString)
     If lngLenChar < 4 Then Exit Function  'Less then 4 chars is not enough to decode
     'Reserve maximum amount of bytes needed to decode string
     ReDim bytDestin(((lngLenChar \ 4) * 3) - 1)
-    bytAddress = lngLenChar
     intCounter = 0
     bytTMP = 0
     MakeDecTab()
