@@ -1673,7 +1673,7 @@ End Sub
 '#  MakeDecTab:
 '#  Creates a Base64 value table
 '#################################################################
-Private Function MakeDecTab()
+Private Sub MakeDecTab()
     Dim lngTMP As Short, intCounter As Short
     'Note: all unused chars are set to -1 in aDecTab()
     'Make -1 all the time. This will hide unused characters
@@ -1715,13 +1715,13 @@ Private Function MakeDecTab()
     '"=" used as padding gets the value 64
     lngTMP = Asc("=")
     aDecTab(lngTMP) = intCounter
-End Function
+End Sub
 
 '#################################################################
 '#  MakeEncTab:
 '#  Creates a Base64 value table
 '#################################################################
-Private Function MakeEncTab()
+Private Sub MakeEncTab()
     Dim lngTMP As Short, intCounter As Short
     intCounter = 0
     'Fill aEncTab(0-63) with chars 65-90, 97-122, 48-57, 43 & 47
@@ -1753,7 +1753,7 @@ Private Function MakeEncTab()
     intCounter = intCounter + 1
 
     '"=" used as padding, so it is not in the table
-End Function
+End Sub
 
 '#################################################################
 '#  SHL2, 4, 6:
