@@ -924,8 +924,8 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     Dim Node(0 To 511) As HUFFMANTREE, CharValue(0 To 255) As byteArray, bytes As byteArray, BytesNeeded As Integer
     Dim FreqArray(0 To 255) As Integer, chars() As Byte, bitReverse(0 To 7) As Byte
     Dim I As Integer, CharCode As Integer
-    Dim J As Integer, HighValue1 As Integer, HighValue2 As Integer
-    Dim NodeIndex As Integer, NodesCount As Short, IndexHigh1 As Integer, IndexHigh2 As Integer
+    Dim J As Integer, LowValue1 As Integer, LowValue2 As Integer
+    Dim NodeIndex As Integer, NodesCount As Short, IndexLow1 As Integer, IndexLow2 As Integer
     Dim ByteCount As Integer, bit As Byte, CurByte As Byte, ByteIndex As Integer
     Dim CharCount As Short     'For storing character count
     Const ProgressRefresh As Short = 1000  'the frequency of progress updates
@@ -1003,31 +1003,31 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
     'character bit sequences take the least amount of bytes
     '---------------------------------------------------------
     For I = NodesCount To 2 Step -1
-        IndexHigh1 = -1 : IndexHigh2 = -1
+        IndexLow1 = -1 : IndexLow2 = -1
 
         '1. Get the two nodes with the lowest values
 
         For J = 0 To NodesCount - 1
             ' Add all elements which are nodes
             If Node(J).ParentNode = -1 Then
-                If IndexHigh1 = -1 Then
-                    HighValue1 = Node(J).Weight : IndexHigh1 = J ' Assign to first
-                ElseIf IndexHigh2 = -1 Then
-                    HighValue2 = Node(J).Weight : IndexHigh2 = J ' Assign to second
+                If IndexLow1 = -1 Then
+                    LowValue1 = Node(J).Weight : IndexLow1 = J ' Assign to first
+                ElseIf IndexLow2 = -1 Then
+                    LowValue2 = Node(J).Weight : IndexLow2 = J ' Assign to second
                 Else
-                    If Node(J).Weight < HighValue1 Then
-                        If Node(J).Weight < HighValue2 Then
-                            If HighValue1 < HighValue2 Then
-                                HighValue2 = Node(J).Weight : IndexHigh2 = J
+                    If Node(J).Weight < LowValue1 Then
+                        If Node(J).Weight < LowValue2 Then
+                            If LowValue1 < LowValue2 Then
+                                LowValue2 = Node(J).Weight : IndexLow2 = J
                             Else
-                                HighValue1 = Node(J).Weight : IndexHigh1 = J
+                                LowValue1 = Node(J).Weight : IndexLow1 = J
                             End If
                         Else
-                            HighValue1 = Node(J).Weight : IndexHigh1 = J
+                            LowValue1 = Node(J).Weight : IndexLow1 = J
                         End If
                     Else
-                        If Node(J).Weight < HighValue2 Then
-                            HighValue2 = Node(J).Weight : IndexHigh2 = J
+                        If Node(J).Weight < LowValue2 Then
+                            LowValue2 = Node(J).Weight : IndexLow2 = J
                         End If
                     End If
                 End If
@@ -1038,13 +1038,13 @@ Private Sub HuffEncodeByte(ByRef byteArray() As Byte, ByRef ByteLen As Integer)
 
         NodeIndex = NodesCount
 
-        Node(NodeIndex).Weight = HighValue1 + HighValue2
-        Node(NodeIndex).LeftNode = IndexHigh1
-        Node(NodeIndex).RightNode = IndexHigh2
+        Node(NodeIndex).Weight = LowValue1 + LowValue2
+        Node(NodeIndex).LeftNode = IndexLow1
+        Node(NodeIndex).RightNode = IndexLow2
         Node(NodeIndex).ParentNode = -1
         Node(NodeIndex).Value = -1
-        Node(IndexHigh1).ParentNode = NodesCount
-        Node(IndexHigh2).ParentNode = NodesCount
+        Node(IndexLow1).ParentNode = NodesCount
+        Node(IndexLow2).ParentNode = NodesCount
         NodesCount = NodesCount + 1
     Next
     '*** END OF ARRANGING HUFFMAN TREE ****
